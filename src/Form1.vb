@@ -618,7 +618,7 @@ Public Class Form1
                     readerUrl = My.Settings.PastUrl
                     ' Any Bing results URL resumes at the search page. The restored
                     ' targetSearchKeyword is typed in again there.
-                    If readerUrl.StartsWith("http://search.bing.com/results.aspx?q=") Then
+                    If readerUrl.StartsWith("http://www.bing.com/search?q=") Then
                         readerUrl = "http://search.bing.com/results.aspx?q="
                     End If
                 End If
