@@ -55,6 +55,8 @@ Public Class CollectTests
                             Assert.True(File.Exists(Path.Combine(Application.StartupPath, "wk_key0.txt")))
                             Assert.Equal(KnownKeywords.Concat(FullRun.Take(3)), ProgramUser.ReadKeywordFile())
 
+                            ' A restart reads the settings that the closing saved.
+                            CollectKeywordTool.My.Settings.Reload()
                             Dim urls As New List(Of String)
                             user.Start("/a")
                             AddHandler user.Form.WebBrowser1.DocumentCompleted, Sub(sender, e) urls.Add(e.Url.AbsoluteUri)
