@@ -97,7 +97,7 @@ Namespace Global.mshtml
                 End If
                 fields.Add(WebUtility.UrlEncode(field.GetAttributeValue("name", "")) & "=" & WebUtility.UrlEncode(HtmlEntity.DeEntitize(value)))
             Next
-            Dim action As New Uri(New Uri(url), HtmlEntity.DeEntitize(form.GetAttributeValue("action", "")))
+            Dim action As New Uri(Resolve(form.GetAttributeValue("action", "")))
             browser.Navigate(New Uri(action.GetLeftPart(UriPartial.Path) & "?" & String.Join("&", fields)))
         End Sub
 
