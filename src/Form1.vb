@@ -722,7 +722,6 @@ Public Class Form1
             Dim title As String = doc.title
             If title.Contains(searchErrorKeyword) Then
                 ' The error page reloads the same URL.
-                currentIndex -= 1
                 DoUrl(readerUrl)
                 Exit Sub
             End If
@@ -884,9 +883,11 @@ Public Class Form1
             DebugUtil.CatchException(ex)
             DoNext2b()
         Finally
-            ' Timer1 is re-armed on every exit path, so a page that raises no DocumentCompleted
-            ' still moves the run on.
-            Timer1.Enabled = True
+            ' While the run goes on, Timer1 is re-armed on every exit path, so a page that raises no
+            ' DocumentCompleted still moves the run on. A paused run leaves it off.
+            If Button1.Enabled = False Then
+                Timer1.Enabled = True
+            End If
         End Try
 
     End Sub

@@ -50,6 +50,8 @@ Public Class CollectTests
                                 End Sub
                             user.Form.Button1.PerformClick()
                             user.WaitUntil(Function() user.Form.Button1.Enabled)
+                            ' Paused, the fallback timer falls silent after its last tick and stops no later page.
+                            user.WaitUntil(Function() Not user.Form.Timer1.Enabled, 15)
                             user.Form.Close()
                             Assert.StartsWith("http://www.bing.com/search?q=", CollectKeywordTool.My.Settings.PastUrl)
                             Assert.True(File.Exists(Path.Combine(Application.StartupPath, "wk_key0.txt")))
@@ -65,6 +67,32 @@ Public Class CollectTests
                             Assert.Equal(KnownKeywords.Concat(FullRun), ProgramUser.ReadKeywordFile())
                             Assert.Contains(END_MESSAGE, user.Messages)
                         End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PageThatFailsToLoadIsLoadedAgainAndTheDirectoryIsWalkedOnce()
+        Dim siteProxy As IWebProxy = WebRequest.DefaultWebProxy
+        Dim closed As New TcpListener(IPAddress.Loopback, 0)
+        closed.Start()
+        closed.Stop()
+        ProgramUser.Run(Sub(user)
+                            ProgramUser.FreshStart(KnownKeywords)
+                            user.Start()
+                            Dim urls As New List(Of String)
+                            AddHandler user.Form.WebBrowser1.DocumentCompleted,
+                                Sub(sender, e)
+                                    urls.Add(e.Url.AbsoluteUri)
+                                    WebRequest.DefaultWebProxy = siteProxy
+                                End Sub
+                            ' The first page is asked of a port that nothing listens on, so the browser shows its error page.
+                            WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", CType(closed.LocalEndpoint, IPEndPoint).Port)
+                            user.Form.Button1.PerformClick()
+                            user.WaitUntil(Function() user.Form.IsDisposed)
+                            Assert.Equal(KnownKeywords.Concat(FullRun), ProgramUser.ReadKeywordFile())
+                            Dim directoryPages As String() = urls.Where(Function(url) url.Contains("keywordlist")).ToArray()
+                            Assert.Equal({directoryPages(0), directoryPages(0), directoryPages.Last()}, directoryPages)
+                        End Sub)
+        WebRequest.DefaultWebProxy = siteProxy
     End Sub
 
     <Fact>
