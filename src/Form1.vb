@@ -707,8 +707,6 @@ Public Class Form1
     Private Sub DoNext3()
 
         Dim doc As HTMLDocument = Nothing
-        Dim searchForm As HTMLFormElement = Nothing
-        Dim searchEls As IHTMLElementCollection = Nothing
         Dim searchErrorKeyword As String = "このページは表示できません"
 
         Try
@@ -718,7 +716,6 @@ Public Class Form1
             doc = Me.WebBrowser1.Document.DomDocument
             Application.DoEvents()
 
-            Dim bodyHtml As String
             Dim title As String = doc.title
             If title.Contains(searchErrorKeyword) Then
                 ' The error page reloads the same URL.
@@ -728,11 +725,6 @@ Public Class Form1
             Dim url As String = doc.url
             ' Saved on every processed page so a resume restarts from the last page reached.
             My.Settings.PastUrl = url
-
-            bodyHtml = ""
-            If doc.body IsNot Nothing Then
-                bodyHtml = doc.body.innerText
-            End If
 
             If url.StartsWith("http://d.hatena.ne.jp/keywordlist?") Then
                 If url.Contains("s=created") Then
@@ -786,22 +778,20 @@ Public Class Form1
                 End If
             Else
                 If url.StartsWith("http://www.bing.com/search?q=") Then
-                    Dim els As IHTMLElementCollection = doc.getElementsByTagName("a")
-                    Dim nextSearchEl As HTMLAnchorElement = Nothing
-                    Dim bodyHTML2 As String = doc.body.innerHTML
-                    Dim iIdx As Int32 = bodyHTML2.IndexOf("<DIV class=qscolumn>")
+                    Dim bodyHtml As String = doc.body.innerHTML
+                    Dim iIdx As Int32 = bodyHtml.IndexOf("<DIV class=qscolumn>")
                     If iIdx > 0 Then
-                        bodyHTML2 = bodyHTML2.Substring(iIdx + 26)
+                        bodyHtml = bodyHtml.Substring(iIdx + 26)
 
-                        iIdx = bodyHTML2.IndexOf("<LI>")
-                        bodyHTML2 = bodyHTML2.Substring(iIdx)
+                        iIdx = bodyHtml.IndexOf("<LI>")
+                        bodyHtml = bodyHtml.Substring(iIdx)
 
-                        Dim iIdx2 As Int32 = bodyHTML2.IndexOf("<DIV class=adB>")
+                        Dim iIdx2 As Int32 = bodyHtml.IndexOf("<DIV class=adB>")
                         If iIdx2 > 0 Then
 
-                            bodyHTML2 = bodyHTML2.Substring(0, iIdx2).Trim()
+                            bodyHtml = bodyHtml.Substring(0, iIdx2).Trim()
 
-                            Dim tmp0() As String = bodyHTML2.Split(ControlChars.Cr)
+                            Dim tmp0() As String = bodyHtml.Split(ControlChars.Cr)
                             Dim resultStr As String = ""
                             For iCnt As Int32 = 0 To tmp0.Length - 1
                                 Dim tmp2 As String = tmp0(iCnt)

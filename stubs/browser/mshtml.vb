@@ -70,8 +70,6 @@ Namespace Global.mshtml
                 Return Nothing
             ElseIf node.Name = "a" Then
                 Return New HTMLAnchorElement(Me, node)
-            ElseIf node.Name = "form" Then
-                Return New HTMLFormElement(Me, node)
             End If
             Return New HTMLElement(Me, node)
         End Function
@@ -177,18 +175,6 @@ Namespace Global.mshtml
                 Return If(value = "", "", document.Resolve(value))
             End Get
         End Property
-
-    End Class
-
-    ''' <summary>
-    ''' フォーム
-    ''' </summary>
-    Public Class HTMLFormElement
-        Inherits HTMLElement
-
-        Friend Sub New(ByVal document As HTMLDocument, ByVal node As HtmlNode)
-            MyBase.New(document, node)
-        End Sub
 
     End Class
 
