@@ -791,28 +791,28 @@ Public Class Form1
 
                             bodyHtml = bodyHtml.Substring(0, iIdx2).Trim()
 
-                            Dim tmp0() As String = bodyHtml.Split(ControlChars.Cr)
+                            Dim resultLines() As String = bodyHtml.Split(ControlChars.Cr)
                             Dim resultStr As String = ""
-                            For iCnt As Int32 = 0 To tmp0.Length - 1
-                                Dim tmp2 As String = tmp0(iCnt)
+                            For iCnt As Int32 = 0 To resultLines.Length - 1
+                                Dim resultLine As String = resultLines(iCnt)
                                 ' Each line is cut from its FORM=QSRE marker. A line without it
                                 ' raises an exception, and the catch below moves to the next
                                 ' keyword.
-                                tmp2 = tmp2.Substring(tmp2.IndexOf("FORM=QSRE"))
-                                tmp2 = tmp2.Replace("<STRONG>", "")
-                                tmp2 = tmp2.Replace("</STRONG>", "")
-                                tmp2 = tmp2.Replace("</A>", "")
+                                resultLine = resultLine.Substring(resultLine.IndexOf("FORM=QSRE"))
+                                resultLine = resultLine.Replace("<STRONG>", "")
+                                resultLine = resultLine.Replace("</STRONG>", "")
+                                resultLine = resultLine.Replace("</A>", "")
                                 ' After the tags are removed, the keyword is the text between the
                                 ' first '>' and the next '<'.
-                                If tmp2.IndexOf(">") > 0 Then
-                                    tmp2 = tmp2.Split(">"c)(1)
+                                If resultLine.IndexOf(">") > 0 Then
+                                    resultLine = resultLine.Split(">"c)(1)
                                 End If
-                                tmp2 = tmp2.Split("<"c)(0)
-                                subKeywordList(kaisouIndex)(iCnt) = tmp2
+                                resultLine = resultLine.Split("<"c)(0)
+                                subKeywordList(kaisouIndex)(iCnt) = resultLine
                                 If My.Settings.DebugMode2 Then
-                                    tmp2 &= "," & kaisouIndex & "-" & iCnt
+                                    resultLine &= "," & kaisouIndex & "-" & iCnt
                                 End If
-                                If AddKeyword(tmp2, resultStr) = False Then
+                                If AddKeyword(resultLine, resultStr) = False Then
                                     Return
                                 End If
                             Next
